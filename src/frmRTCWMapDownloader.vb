@@ -150,7 +150,7 @@ Public Class frmRTCWMapDownloader
             For Each objProcess In Process.GetProcesses
                 If objProcess.ProcessName = "WolfMP" Then
                     Dim sTMP As String = objProcess.MainModule.FileName
-                    Dim sTMP_ As String = sTMP.Remove(sTMP.LastIndexOf("\"), 11)
+                    Dim sTMP_ As String = Path.GetDirectoryName(sTMP)
 
                     If RTCWPath = sTMP_ Then Exit Sub
 
@@ -161,13 +161,13 @@ Public Class frmRTCWMapDownloader
                     CheckTMPFiles()
 
                     Exit Sub
-                Else
-                    If Not RTCWPath = "" Then
-                        RTCWPath = ""
-                        fswMaps.EnableRaisingEvents = False
-                    End If
                 End If
             Next
+
+            If Not RTCWPath = "" Then
+                RTCWPath = ""
+                fswMaps.EnableRaisingEvents = False
+            End If
         Catch ex As Exception
         End Try
     End Sub

@@ -17,7 +17,7 @@ Namespace My
         
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>  _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = Global.RTCWMapDownloader.frmMain
+            Me.MainForm = Global.RTCWMapDownloader.frmRTCWMapDownloader
         End Sub
     End Class
 End Namespace
