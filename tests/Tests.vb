@@ -6,7 +6,7 @@ Friend Class App
     Function MakeMainForm() As frmRTCWMapDownloader
         OnCreateMainForm()
         MainForm.Show()
-        Application.DoEvents()
+        Tests.WaitFor(Function() False, 1)
         Return MainForm
     End Function
 End Class
@@ -20,15 +20,21 @@ Public Class Tests
     ReadOnly sService As String
     ReadOnly service As Process
 
+    Shared Sub New()
+        'Mono may still paint a form that a test has disposed; unhandled, that would close every form.
+        AddHandler Application.ThreadException, Sub(sender, e) If Not TypeOf e.Exception Is ObjectDisposedException Then Throw e.Exception
+    End Sub
+
     Sub New()
         Environment.SetEnvironmentVariable("USER32_WINDOWS", Directory.CreateDirectory(Path.Combine(sMaps, "windows")).FullName)
         Directory.Delete(Path.Combine(sGame, "Main"), True)
         Directory.CreateDirectory(Path.Combine(sGame, "Main"))
         Dim port As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         port.Start()
-        sService = "http://127.0.0.1:" & CType(port.LocalEndpoint, Net.IPEndPoint).Port
+        Dim nPort As Integer = CType(port.LocalEndpoint, Net.IPEndPoint).Port
         port.Stop()
-        service = Process.Start("mono", Path.Combine(sRoot, "stubs/mapdb/bin/Debug/net48/mapdb.exe") & " " & sService.Substring(17) & " " & sMaps)
+        sService = "http://127.0.0.1:" & nPort
+        service = Process.Start("mono", Path.Combine(sRoot, "stubs/mapdb/bin/Debug/net48/mapdb.exe") & " " & nPort & " " & sMaps)
         Global.RTCWMapDownloader.My.MySettings.Default("RTCWMapDownloader_mapdb_InteropTest") = sService & "/rtcw/mapdownloader/downloadws.php"
         WaitFor(Function() New mapdb.InteropTest().latestVersion("1.0.0.0"))
     End Sub
@@ -38,6 +44,7 @@ Public Class Tests
         For Each game As Process In Process.GetProcessesByName("WolfMP")
             game.Kill()
         Next
+        Directory.Delete(sMaps, True)
     End Sub
 
     Shared Sub WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 20)
