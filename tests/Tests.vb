@@ -61,7 +61,7 @@ Public Class Tests
 
     Function StartGame(ByVal sArgs As String) As Process
         Dim game As Process = Process.Start(New ProcessStartInfo(Path.Combine(sGame, "WolfMP.exe"), sArgs) With {.WorkingDirectory = sGame, .UseShellExecute = False})
-        WaitFor(Function() File.Exists(Path.Combine(sMaps, "windows/3/class")))
+        WaitFor(Function() ConsoleText() <> "")
         Return game
     End Function
 
@@ -153,9 +153,8 @@ Public Class Tests
                                End Sub
         f.Close()
         Assert.False(f.IsDisposed)
-        Dim sMap As String = Path.Combine(sGame, "Main/mp_test.pk3")
         WaitFor(Function() Console.GetServerIP <> "", 30)
-        Assert.Equal(data, File.ReadAllBytes(sMap))
+        Assert.Equal(data, File.ReadAllBytes(Path.Combine(sGame, "Main/mp_test.pk3")))
         Assert.Empty(Directory.GetFiles(Path.Combine(sGame, "Main"), "*.tmp"))
         Assert.Equal("127.0.0.1:27960", Console.GetServerIP)
         Assert.Single(Process.GetProcessesByName("WolfMP"))
