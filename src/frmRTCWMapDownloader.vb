@@ -47,7 +47,7 @@ Public Class frmRTCWMapDownloader
         If fileDownloader Is Nothing Then
             fileDownloader = New WebClient
         End If
-        fileDownloader.DownloadFileAsync(New Uri(remoteUrl), localFilePath)
+        fileDownloader.DownloadFileAsync(New Uri(remoteUrl), localFilePath, localFilePath)
     End Sub
 
     Private WithEvents fileDownloader As WebClient
@@ -67,7 +67,12 @@ Public Class frmRTCWMapDownloader
 
         CheckTMPFiles()
         HideNow()
-        LaunchAndConnect()
+        If e.Error Is Nothing AndAlso Not e.Cancelled Then
+            LaunchAndConnect()
+        Else
+            File.Delete(e.UserState)
+            MessageBox.Show("Failed to download the map.", "Error",MessageBoxButtons.OK,MessageBoxIcon.Stop)
+        End If
         ResetIPAndUrl()
 
         tmrProcessScanner.Start()

@@ -40,7 +40,7 @@ Public Class Tests
     End Sub
 
     Sub Dispose() Implements IDisposable.Dispose
-        service.Kill()
+        If Not service.HasExited Then service.Kill()
         For Each game As Process In Process.GetProcessesByName("WolfMP")
             game.Kill()
         Next
@@ -170,6 +170,31 @@ Public Class Tests
         Assert.False(game.HasExited)
         Assert.True(f.tmrProcessScanner.Enabled)
         Assert.False(File.Exists(Path.Combine(sGame, "Main/mp_unknown.pk3")))
+        Assert.True(File.Exists(Path.Combine(sGame, "Main/mp_unknown.pk3.tmp")))
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Sub FailedDownloadIsShownAndRemoved()
+        'A map that the service finds but never reads: it hangs before answering, then goes away.
+        Process.Start("mkfifo", Path.Combine(sMaps, "mp_test.pk3")).WaitForExit()
+        Dim f As frmRTCWMapDownloader = New App().MakeMainForm()
+        StartGame("+connect 127.0.0.1:27960 +pak mp_test")
+        WaitFor(Function() f.Opacity > 0)
+        service.Kill()
+        Dim bShown As Boolean = False
+        Dim timer As New Timer With {.Interval = 200, .Enabled = True}
+        AddHandler timer.Tick, Sub()
+                                   For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(m) m.Text = "Error").ToList
+                                       bShown = True
+                                       box.Close()
+                                   Next
+                               End Sub
+        WaitFor(Function() bShown AndAlso f.tmrProcessScanner.Enabled)
+        timer.Stop()
+        Assert.True(bShown)
+        Assert.Empty(Directory.GetFiles(Path.Combine(sGame, "Main")))
+        Assert.Empty(Process.GetProcessesByName("WolfMP"))
         f.Dispose()
     End Sub
 End Class
