@@ -154,12 +154,11 @@ Public Class frmRTCWMapDownloader
 
             For Each objProcess In Process.GetProcesses
                 If objProcess.ProcessName = "WolfMP" Then
-                    Dim sTMP As String = objProcess.MainModule.FileName
-                    Dim sTMP_ As String = Path.GetDirectoryName(sTMP)
+                    Dim sWolfPath As String = Path.GetDirectoryName(objProcess.MainModule.FileName)
 
-                    If RTCWPath = sTMP_ Then Exit Sub
+                    If RTCWPath = sWolfPath Then Exit Sub
 
-                    RTCWPath = sTMP_
+                    RTCWPath = sWolfPath
 
                     fswMaps.Path = RTCWPath & "\Main"
                     fswMaps.EnableRaisingEvents = True
