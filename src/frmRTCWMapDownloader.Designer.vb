@@ -27,7 +27,7 @@ Partial Class frmRTCWMapDownloader
     Me.fswMaps = New System.IO.FileSystemWatcher
     Me.gpbDownloads = New System.Windows.Forms.GroupBox
     Me.lblFile = New System.Windows.Forms.Label
-    Me.lblBRemaining = New System.Windows.Forms.Label
+    Me.lblBTotal = New System.Windows.Forms.Label
     Me.lblBDownloaded = New System.Windows.Forms.Label
     Me.pbStatus = New System.Windows.Forms.ProgressBar
     Me.niTray = New System.Windows.Forms.NotifyIcon(Me.components)
@@ -49,7 +49,7 @@ Partial Class frmRTCWMapDownloader
     'gpbDownloads
     '
     Me.gpbDownloads.Controls.Add(Me.lblFile)
-    Me.gpbDownloads.Controls.Add(Me.lblBRemaining)
+    Me.gpbDownloads.Controls.Add(Me.lblBTotal)
     Me.gpbDownloads.Controls.Add(Me.lblBDownloaded)
     Me.gpbDownloads.Controls.Add(Me.pbStatus)
     Me.gpbDownloads.Location = New System.Drawing.Point(12, 12)
@@ -68,14 +68,14 @@ Partial Class frmRTCWMapDownloader
     Me.lblFile.TabIndex = 3
     Me.lblFile.Text = "File:"
     '
-    'lblBRemaining
+    'lblBTotal
     '
-    Me.lblBRemaining.AutoSize = True
-    Me.lblBRemaining.Location = New System.Drawing.Point(24, 42)
-    Me.lblBRemaining.Name = "lblBRemaining"
-    Me.lblBRemaining.Size = New System.Drawing.Size(55, 13)
-    Me.lblBRemaining.TabIndex = 2
-    Me.lblBRemaining.Text = "Total size:"
+    Me.lblBTotal.AutoSize = True
+    Me.lblBTotal.Location = New System.Drawing.Point(24, 42)
+    Me.lblBTotal.Name = "lblBTotal"
+    Me.lblBTotal.Size = New System.Drawing.Size(55, 13)
+    Me.lblBTotal.TabIndex = 2
+    Me.lblBTotal.Text = "Total size:"
     '
     'lblBDownloaded
     '
@@ -150,7 +150,7 @@ Partial Class frmRTCWMapDownloader
     Friend WithEvents fswMaps As System.IO.FileSystemWatcher
     Friend WithEvents gpbDownloads As System.Windows.Forms.GroupBox
     Friend WithEvents pbStatus As System.Windows.Forms.ProgressBar
-    Friend WithEvents lblBRemaining As System.Windows.Forms.Label
+    Friend WithEvents lblBTotal As System.Windows.Forms.Label
     Friend WithEvents lblBDownloaded As System.Windows.Forms.Label
     Friend WithEvents lblFile As System.Windows.Forms.Label
     Friend WithEvents niTray As System.Windows.Forms.NotifyIcon

@@ -56,14 +56,14 @@ Public Class frmRTCWMapDownloader
         pbStatus.Value = Math.Round(pbStatus.Maximum * e.ProgressPercentage / 100)
 
         lblBDownloaded.Text = "Downloaded: " & clsHelper.BytesToMegabytes(e.BytesReceived) & " MB"
-        lblBRemaining.Text = "Total size: " & clsHelper.BytesToMegabytes(e.TotalBytesToReceive) & " MB"
+        lblBTotal.Text = "Total size: " & clsHelper.BytesToMegabytes(e.TotalBytesToReceive) & " MB"
     End Sub
 
     Private Sub fileDownloader_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles fileDownloader.DownloadFileCompleted
         pbStatus.Value = 0
         lblFile.Text = "File: "
         lblBDownloaded.Text = "Downloaded: "
-        lblBRemaining.Text = "Total size: "
+        lblBTotal.Text = "Total size: "
 
         CheckTMPFiles()
         HideNow()
